@@ -1,0 +1,61 @@
+''' <summary>
+''' Starts the built service as its users start it, in a folder of its own with a new database made
+''' from src/schema.sql, and hands out SOAP clients for its endpoints.
+''' </summary>
+Public Class ServiceHost
+    Implements IDisposable
+
+    Public ReadOnly Folder As String = Directory.CreateTempSubdirectory("teldatix").FullName
+    Private ReadOnly Address As String
+    Private ReadOnly Service As Process
+
+    Public Sub New()
+        Using Database As New SqliteConnection("Data Source=" & Path.Combine(Folder, "teldatix.db"))
+            Database.Open()
+            Using Command As SqliteCommand = Database.CreateCommand()
+                Command.CommandText = File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "schema.sql"))
+                Command.ExecuteNonQuery()
+            End Using
+        End Using
+        Address = "http://127.0.0.1:" & FreePort()
+        Service = Start(Path.Combine(AppContext.BaseDirectory, "TeldaTix.dll"), "--urls", Address)
+        Using Http As New Net.Http.HttpClient()
+            For Attempt As Integer = 1 To 100
+                Try
+                    Http.GetStringAsync(Address & "/Service1.svc?wsdl").Wait()
+                    Return
+                Catch ex As AggregateException
+                    Threading.Thread.Sleep(200)
+                End Try
+            Next
+        End Using
+        Throw New TimeoutException("the service did not start at " & Address)
+    End Sub
+
+    Public Function Start(ParamArray Arguments As String()) As Process
+        Dim Info As New ProcessStartInfo("dotnet", Arguments) With {.WorkingDirectory = Folder}
+        Return Process.Start(Info)
+    End Function
+
+    Public Shared Function FreePort() As Integer
+        Dim Listener As New TcpListener(IPAddress.Loopback, 0)
+        Listener.Start()
+        FreePort = CType(Listener.LocalEndpoint, IPEndPoint).Port
+        Listener.Stop()
+    End Function
+
+    Public Function Client(Of T)(ByVal ServicePath As String) As T
+        Dim Binding As New BasicHttpBinding With {.MaxReceivedMessageSize = Integer.MaxValue, .ReaderQuotas = XmlDictionaryReaderQuotas.Max}
+        Return New ChannelFactory(Of T)(Binding, New EndpointAddress(Address & ServicePath)).CreateChannel()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Service.Kill(True)
+        Service.WaitForExit()
+    End Sub
+End Class
+
+<CollectionDefinition("service")>
+Public Class ServiceCollection
+    Implements ICollectionFixture(Of ServiceHost)
+End Class

@@ -1,0 +1,55 @@
+<Collection("service")>
+Public Class UsersTests
+    Private ReadOnly Crm As ICydanexCRM
+
+    Public Sub New(Host As ServiceHost)
+        Crm = Host.Client(Of ICydanexCRM)("/CydanexCRM.svc")
+    End Sub
+
+    Private Function Register(ByVal Email As String) As JObject
+        Assert.Equal("True", Crm.RegisterUser("token", "ENT-U", 7, "Ms", "Thandi", "Mokoena", "Buyer", "ZA", "Mining", "011", "012", Email, "User"))
+        Return CType(Rows(Crm.GetAllUsers("token", Email, False, False)).Single(), JObject)
+    End Function
+
+    Private Function SetPassword(ByVal User As JObject, ByVal Password As String, ByVal Accepted As Boolean) As String
+        Return Crm.UpdateUser("token", User.Value(Of Integer)("UserID"), "ENT-U", 7, "Ms", "Thandi", "Mokoena", "Buyer", "ZA", "Mining", "011", "012", User.Value(Of String)("Email"), "User", Password, Accepted, New Date(2026, 3, 4))
+    End Function
+
+    <Fact>
+    Public Sub RegisteredUserIsFoundBySearchTextAndByTheAcceptedFilter()
+        Dim User As JObject = Register("found@example.com")
+        Assert.Equal("Mokoena", User.Value(Of String)("Surname"))
+        Assert.False(User.Value(Of Boolean)("Accepted"))
+
+        Dim Email As String = User.Value(Of String)("Email")
+        Assert.Contains(Rows(Crm.GetAllUsers("token", "", False, True)), Function(Row) Row.Value(Of String)("Email") = Email)
+        Assert.DoesNotContain(Rows(Crm.GetAllUsers("token", "", True, True)), Function(Row) Row.Value(Of String)("Email") = Email)
+        Assert.Empty(Rows(Crm.GetAllUsers("token", "found@example", True, True)))
+
+        Assert.Equal("True", SetPassword(User, "secret", True))
+        Assert.Single(Rows(Crm.GetAllUsers("token", "found@example", True, True)))
+        Assert.Empty(Rows(Crm.GetAllUsers("token", "nobody-has-this", False, False)))
+    End Sub
+
+    <Fact>
+    Public Sub PasswordSetThroughUpdateUserSignsTheUserIn()
+        Dim User As JObject = Register("signin@example.com")
+        Assert.Equal("True", SetPassword(User, "Correct Horse 9", True))
+
+        Dim Stored As String = Rows(Crm.GetSpecUser("token", User.Value(Of Integer)("UserID")))(0).Value(Of String)("Password")
+        Assert.NotEqual("Correct Horse 9", Stored)
+        Assert.Equal("True", Crm.AuthenticateUser("token", "signin@example.com", "Correct Horse 9"))
+        Assert.Equal("False", Crm.AuthenticateUser("token", "signin@example.com", "correct horse 9"))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateUserLastLoggedInChangesOnlyThatTime()
+        Dim User As JObject = Register("lastlogin@example.com")
+        Dim SignedIn As New Date(2026, 12, 15, 9, 30, 5)
+        Assert.Equal("True", Crm.UpdateUserLastLoggedIn("token", User.Value(Of Integer)("UserID"), SignedIn))
+
+        Dim Row As JToken = Rows(Crm.GetSpecUser("token", User.Value(Of Integer)("UserID")))(0)
+        Assert.Equal(SignedIn, Row.Value(Of Date)("LastLoggedIn"))
+        Assert.Equal("Thandi", Row.Value(Of String)("Name"))
+    End Sub
+End Class
