@@ -92,7 +92,7 @@ Public Class Customers
 
         Dim str As String
         str = " UPDATE Entity "
-        str += " SET EntityName = @EntityName, EntityType = @EntityType, Branches = @Branches, Street = @Street, Suburb = @Suburb, Town = @Town, Province = @Province, Country = @Country, PostalBoxNumber = @PostalBoxNumber, PostalDistrict = @PostalDistrict, PostalCountry = @PostalCountry, TelNumber = @TelNumber, Website = @Website, FaxAddress = @FaxAddress, MarketSegment = @MarketSegment, Industry = @Industry, ProductsSold = @ProductsSold, ProductsBought = @ProductsBought, SalesPerson = @SalesPerson, OnHold = @OnHold, Contract = @Contract"
+        str += " SET EntityName = @EntityName, EntityType = @EntityType, EntityNumber = @EntityNumber, Branches = @Branches, Street = @Street, Suburb = @Suburb, Town = @Town, Province = @Province, Country = @Country, PostalBoxNumber = @PostalBoxNumber, PostalDistrict = @PostalDistrict, PostalCountry = @PostalCountry, TelNumber = @TelNumber, Website = @Website, FaxAddress = @FaxAddress, MarketSegment = @MarketSegment, Industry = @Industry, ProductSold = @ProductsSold, ProductsBought = @ProductsBought, SalesPerson = @SalesPerson, OnHold = @OnHold, Contract = @Contract"
         str += " WHERE (CustomerID = @CustomerID) "
 
         cmdCust.CommandText = str

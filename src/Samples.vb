@@ -127,10 +127,7 @@ Public Class Samples
 
         Dim oSQLQuery As String = " UPDATE tbl_Samples "
         oSQLQuery += " SET EntityKey = @EntityKey, ReportName = @ReportName, RequestOrigin = @RequestOrigin, Customer = @Customer, ContactPerson = @ContactPerson, Products = @Products, Quantities = @Quantities, Comments = @Comments, Delivery = @Delivery, Instructions = @Instructions, ReasonForSample = @ReasonForSample, RequestedBy = @RequestedBy, AdditionalInfo = @AdditionalInfo, SamplePickedBy = @SamplePickedBy, DatePicked = @DatePicked, SendorCollect = @SendorCollect, SentTo = @SentTo, Message = @Message, Completed = @Completed "
-        ' A row changes only when its stored Completed already equals the value passed in, so this
-        ' call cannot move a record between Completed states. If nothing matches, no row changes
-        ' and the result is still "True".
-        oSQLQuery += " WHERE (SampleID = @SampleID) AND (Completed = @Completed) "
+        oSQLQuery += " WHERE (SampleID = @SampleID) "
 
         oSQLCommand.CommandText = oSQLQuery
         oSQLCommand.CommandType = CommandType.Text
