@@ -1,14 +1,14 @@
 <Collection("service")>
 Public Class CustomersTests
-    Private ReadOnly Crm As ICydanexCRM
+    Inherits CrmTests
 
     Public Sub New(Host As ServiceHost)
-        Crm = Host.Client(Of ICydanexCRM)("/CydanexCRM.svc")
+        MyBase.New(Host)
     End Sub
 
     Private Function Insert(ByVal Name As String, ByVal Number As String) As JToken
-        Assert.Equal("True", Crm.InsertCustomer("token", Name, "Mine", Number, "2", "1 Main Rd", "Rosebank", "Johannesburg", "Gauteng", "ZA", "PO 12", "North", "011 555", "ZA", "example.com", "011 556", "Coal", "Mining", "Conveyors", "Belts", "Sipho", "No", "Yes"))
-        Return Rows(Crm.GetAllCustomers("token", Name)).Single()
+        Assert.Equal("True", Crm.InsertCustomer(Token, Name, "Mine", Number, "2", "1 Main Rd", "Rosebank", "Johannesburg", "Gauteng", "ZA", "PO 12", "North", "011 555", "ZA", "example.com", "011 556", "Coal", "Mining", "Conveyors", "Belts", "Sipho", "No", "Yes"))
+        Return Rows(Crm.GetAllCustomers(Token, Name)).Single()
     End Function
 
     <Fact>
@@ -17,12 +17,12 @@ Public Class CustomersTests
         Insert("Osprey Traders", "OT-2002")
         Dim CustomerID As Integer = Customer.Value(Of Integer)("CustomerID")
 
-        Assert.Equal("True", Crm.UpdateCustomer("token", CustomerID, "Kestrel Holdings", "Mine", "KH-1999", "2", "1 Main Rd", "Rosebank", "Johannesburg", "Gauteng", "ZA", "PO 12", "North", "011 555", "ZA", "example.com", "011 556", "Coal", "Mining", "Pulleys", "Belts", "Sipho", "No", "Yes"))
+        Assert.Equal("True", Crm.UpdateCustomer(Token, CustomerID, "Kestrel Holdings", "Mine", "KH-1999", "2", "1 Main Rd", "Rosebank", "Johannesburg", "Gauteng", "ZA", "PO 12", "North", "011 555", "ZA", "example.com", "011 556", "Coal", "Mining", "Pulleys", "Belts", "Sipho", "No", "Yes"))
 
-        Dim Row As JToken = Rows(Crm.GetSpecCustomer("token", CustomerID)).Single()
+        Dim Row As JToken = Rows(Crm.GetSpecCustomer(Token, CustomerID)).Single()
         Assert.Equal("Pulleys", Row.Value(Of String)("ProductSold"))
         Assert.Equal("KH-1999", Row.Value(Of String)("EntityNumber"))
-        Assert.Equal("OT-2002", Rows(Crm.GetAllCustomers("token", "Osprey")).Single().Value(Of String)("EntityNumber"))
+        Assert.Equal("OT-2002", Rows(Crm.GetAllCustomers(Token, "Osprey")).Single().Value(Of String)("EntityNumber"))
     End Sub
 
     <Fact>
@@ -30,9 +30,9 @@ Public Class CustomersTests
         Insert("Harrier Cement", "HC-3003")
         Insert("Falcon Steel", "FS-4004")
 
-        Assert.Equal("Harrier Cement", Rows(Crm.GetAllCustomers("token", "rier Cem")).Single().Value(Of String)("EntityName"))
-        Assert.Equal("Falcon Steel", Rows(Crm.GetAllCustomers("token", "S-400")).Single().Value(Of String)("EntityName"))
-        Dim All As JArray = Rows(Crm.GetAllCustomers("token", ""))
+        Assert.Equal("Harrier Cement", Rows(Crm.GetAllCustomers(Token, "rier Cem")).Single().Value(Of String)("EntityName"))
+        Assert.Equal("Falcon Steel", Rows(Crm.GetAllCustomers(Token, "S-400")).Single().Value(Of String)("EntityName"))
+        Dim All As JArray = Rows(Crm.GetAllCustomers(Token, ""))
         Assert.Contains(All, Function(Row) Row.Value(Of String)("EntityName") = "Harrier Cement")
         Assert.Contains(All, Function(Row) Row.Value(Of String)("EntityName") = "Falcon Steel")
     End Sub

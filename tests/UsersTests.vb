@@ -1,18 +1,18 @@
 <Collection("service")>
 Public Class UsersTests
-    Private ReadOnly Crm As ICydanexCRM
+    Inherits CrmTests
 
     Public Sub New(Host As ServiceHost)
-        Crm = Host.Client(Of ICydanexCRM)("/CydanexCRM.svc")
+        MyBase.New(Host)
     End Sub
 
     Private Function Register(ByVal Email As String) As JObject
-        Assert.Equal("True", Crm.RegisterUser("token", "ENT-U", 7, "Ms", "Thandi", "Mokoena", "Buyer", "ZA", "Mining", "011", "012", Email, "User"))
-        Return CType(Rows(Crm.GetAllUsers("token", Email, False, False)).Single(), JObject)
+        Assert.Equal("True", Crm.RegisterUser(Token, "ENT-U", 7, "Ms", "Thandi", "Mokoena", "Buyer", "ZA", "Mining", "011", "012", Email, "User"))
+        Return CType(Rows(Crm.GetAllUsers(Token, Email, False, False)).Single(), JObject)
     End Function
 
     Private Function SetPassword(ByVal User As JObject, ByVal Password As String, ByVal Accepted As Boolean) As String
-        Return Crm.UpdateUser("token", User.Value(Of Integer)("UserID"), "ENT-U", 7, "Ms", "Thandi", "Mokoena", "Buyer", "ZA", "Mining", "011", "012", User.Value(Of String)("Email"), "User", Password, Accepted, New Date(2026, 3, 4))
+        Return Crm.UpdateUser(Token, User.Value(Of Integer)("UserID"), "ENT-U", 7, "Ms", "Thandi", "Mokoena", "Buyer", "ZA", "Mining", "011", "012", User.Value(Of String)("Email"), "User", Password, Accepted, New Date(2026, 3, 4))
     End Function
 
     <Fact>
@@ -22,13 +22,13 @@ Public Class UsersTests
         Assert.False(User.Value(Of Boolean)("Accepted"))
 
         Dim Email As String = User.Value(Of String)("Email")
-        Assert.Contains(Rows(Crm.GetAllUsers("token", "", False, True)), Function(Row) Row.Value(Of String)("Email") = Email)
-        Assert.DoesNotContain(Rows(Crm.GetAllUsers("token", "", True, True)), Function(Row) Row.Value(Of String)("Email") = Email)
-        Assert.Empty(Rows(Crm.GetAllUsers("token", "found@example", True, True)))
+        Assert.Contains(Rows(Crm.GetAllUsers(Token, "", False, True)), Function(Row) Row.Value(Of String)("Email") = Email)
+        Assert.DoesNotContain(Rows(Crm.GetAllUsers(Token, "", True, True)), Function(Row) Row.Value(Of String)("Email") = Email)
+        Assert.Empty(Rows(Crm.GetAllUsers(Token, "found@example", True, True)))
 
         Assert.Equal("True", SetPassword(User, "secret", True))
-        Assert.Single(Rows(Crm.GetAllUsers("token", "found@example", True, True)))
-        Assert.Empty(Rows(Crm.GetAllUsers("token", "nobody-has-this", False, False)))
+        Assert.Single(Rows(Crm.GetAllUsers(Token, "found@example", True, True)))
+        Assert.Empty(Rows(Crm.GetAllUsers(Token, "nobody-has-this", False, False)))
     End Sub
 
     <Fact>
@@ -36,19 +36,19 @@ Public Class UsersTests
         Dim User As JObject = Register("signin@example.com")
         Assert.Equal("True", SetPassword(User, "Correct Horse 9", True))
 
-        Dim Stored As String = Rows(Crm.GetSpecUser("token", User.Value(Of Integer)("UserID")))(0).Value(Of String)("Password")
+        Dim Stored As String = Rows(Crm.GetSpecUser(Token, User.Value(Of Integer)("UserID")))(0).Value(Of String)("Password")
         Assert.NotEqual("Correct Horse 9", Stored)
-        Assert.Equal("True", Crm.AuthenticateUser("token", "signin@example.com", "Correct Horse 9"))
-        Assert.Equal("False", Crm.AuthenticateUser("token", "signin@example.com", "correct horse 9"))
+        Assert.Equal("True", Crm.AuthenticateUser(Token, "signin@example.com", "Correct Horse 9"))
+        Assert.Equal("False", Crm.AuthenticateUser(Token, "signin@example.com", "correct horse 9"))
     End Sub
 
     <Fact>
     Public Sub UpdateUserLastLoggedInChangesOnlyThatTime()
         Dim User As JObject = Register("lastlogin@example.com")
         Dim SignedIn As New Date(2026, 12, 15, 9, 30, 5)
-        Assert.Equal("True", Crm.UpdateUserLastLoggedIn("token", User.Value(Of Integer)("UserID"), SignedIn))
+        Assert.Equal("True", Crm.UpdateUserLastLoggedIn(Token, User.Value(Of Integer)("UserID"), SignedIn))
 
-        Dim Row As JToken = Rows(Crm.GetSpecUser("token", User.Value(Of Integer)("UserID")))(0)
+        Dim Row As JToken = Rows(Crm.GetSpecUser(Token, User.Value(Of Integer)("UserID")))(0)
         Assert.Equal(SignedIn, Row.Value(Of Date)("LastLoggedIn"))
         Assert.Equal("Thandi", Row.Value(Of String)("Name"))
     End Sub
