@@ -1,13 +1,15 @@
 ''' <summary>
 ''' Starts the built service as its users start it, in a folder of its own with a new database made
-''' from src/schema.sql, and hands out SOAP clients for its endpoints.
+''' from src/schema.sql, beside the SMTP stand-in, and hands out SOAP clients for its endpoints.
 ''' </summary>
 Public Class ServiceHost
     Implements IDisposable
 
     Public ReadOnly Folder As String = Directory.CreateTempSubdirectory("teldatix").FullName
+    Public ReadOnly Mail As String = Path.Combine(Folder, "mail")
     Private ReadOnly Address As String
     Private ReadOnly Service As Process
+    Private ReadOnly Smtp As Process
 
     Public Sub New()
         Using Database As New SqliteConnection("Data Source=" & Path.Combine(Folder, "teldatix.db"))
@@ -17,19 +19,27 @@ Public Class ServiceHost
                 Command.ExecuteNonQuery()
             End Using
         End Using
+        Dim ServiceDll As String = Path.Combine(AppContext.BaseDirectory, "TeldaTix.dll")
+        Dim Settings As KeyValueConfigurationCollection = ConfigurationManager.OpenExeConfiguration(ServiceDll).AppSettings.Settings
+        Smtp = Start(Path.Combine(AppContext.BaseDirectory, "SmtpStandIn.dll"), ServiceDll & ".config", Mail)
         Address = "http://127.0.0.1:" & FreePort()
-        Service = Start(Path.Combine(AppContext.BaseDirectory, "TeldaTix.dll"), "--urls", Address)
+        Service = Start(ServiceDll, "--urls", Address)
         Using Http As New Net.Http.HttpClient()
-            For Attempt As Integer = 1 To 100
-                Try
-                    Http.GetStringAsync(Address & "/Service1.svc?wsdl").Wait()
-                    Return
-                Catch ex As AggregateException
-                    Threading.Thread.Sleep(200)
-                End Try
-            Next
+            WaitFor(Sub() Http.GetStringAsync(Address & "/Service1.svc?wsdl").Wait())
         End Using
-        Throw New TimeoutException("the service did not start at " & Address)
+        WaitFor(Sub() Call New TcpClient(Settings("SmtpHost").Value, CInt(Settings("SmtpPort").Value)).Dispose())
+    End Sub
+
+    Private Shared Sub WaitFor(ByVal Ready As Action)
+        For Attempt As Integer = 1 To 100
+            Try
+                Ready()
+                Return
+            Catch ex As Exception
+                Threading.Thread.Sleep(200)
+            End Try
+        Next
+        Throw New TimeoutException("a started program did not answer")
     End Sub
 
     Public Function Start(ParamArray Arguments As String()) As Process
@@ -50,8 +60,10 @@ Public Class ServiceHost
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Service.Kill(True)
-        Service.WaitForExit()
+        For Each Program As Process In {Service, Smtp}
+            Program.Kill(True)
+            Program.WaitForExit()
+        Next
     End Sub
 End Class
 
