@@ -4,7 +4,6 @@
 ' INSERT in the same text gives the new row's identity, parameter names match the text in any case,
 ' a parameter the text doesn't use is ignored, and one whose value is Nothing is refused as not
 ' supplied. Each result set fills a table named as SqlDataAdapter names them (Table, Table1, ...).
-Imports Microsoft.Data.Sqlite
 
 Namespace Global.System.Data.SqlClient
 
