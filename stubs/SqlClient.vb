@@ -3,7 +3,7 @@
 ' Microsoft.Data.Sqlite. What src/ relies on of SQL Server holds: "SELECT SCOPE_IDENTITY()" after an
 ' INSERT in the same text gives the new row's identity, parameter names match the text in any case,
 ' a parameter the text doesn't use is ignored, and one whose value is Nothing is refused as not
-' supplied. Each result set fills a table named as SqlDataAdapter names them (Table, Table1, ...).
+' supplied. Fill puts the rows in a table named Table, as SqlDataAdapter names the first.
 
 Namespace Global.System.Data.SqlClient
 
@@ -55,8 +55,9 @@ Namespace Global.System.Data.SqlClient
         Private Function Bind(command As SqliteCommand, name As String) As String
             If Not Parameters.ContainsKey(name) Then Throw New DataException("Must declare the scalar variable """ & name & """.")
             If Parameters(name) Is Nothing Then Throw New DataException("The parameterized query expects the parameter '" & name & "', which was not supplied.")
-            If Not command.Parameters.Contains(name.ToLowerInvariant()) Then command.Parameters.AddWithValue(name.ToLowerInvariant(), Parameters(name))
-            Return name.ToLowerInvariant()
+            Dim sqliteName As String = name.ToLowerInvariant()
+            If Not command.Parameters.Contains(sqliteName) Then command.Parameters.AddWithValue(sqliteName, Parameters(name))
+            Return sqliteName
         End Function
     End Class
 
@@ -72,20 +73,18 @@ Namespace Global.System.Data.SqlClient
 
         Public Sub Fill(dataSet As DataSet)
             Using command As SqliteCommand = SelectCommand.ToSqlite(), reader As SqliteDataReader = command.ExecuteReader()
-                Do While reader.FieldCount > 0
-                    Dim table As DataTable = dataSet.Tables.Add("Table" & If(dataSet.Tables.Count = 0, "", CStr(dataSet.Tables.Count)))
+                If reader.FieldCount = 0 Then Return
+                Dim table As DataTable = dataSet.Tables.Add("Table")
+                For i As Integer = 0 To reader.FieldCount - 1
+                    table.Columns.Add(reader.GetName(i), ColumnType(reader, i))
+                Next
+                While reader.Read()
+                    Dim row As DataRow = table.NewRow()
                     For i As Integer = 0 To reader.FieldCount - 1
-                        table.Columns.Add(reader.GetName(i), ColumnType(reader, i))
+                        If Not reader.IsDBNull(i) Then row(i) = Convert.ChangeType(reader.GetValue(i), table.Columns(i).DataType, CultureInfo.InvariantCulture)
                     Next
-                    While reader.Read()
-                        Dim row As DataRow = table.NewRow()
-                        For i As Integer = 0 To reader.FieldCount - 1
-                            If Not reader.IsDBNull(i) Then row(i) = Convert.ChangeType(reader.GetValue(i), table.Columns(i).DataType, CultureInfo.InvariantCulture)
-                        Next
-                        table.Rows.Add(row)
-                    End While
-                    If Not reader.NextResult() Then Exit Do
-                Loop
+                    table.Rows.Add(row)
+                End While
             End Using
         End Sub
 
