@@ -5,7 +5,7 @@
 Public Class ServiceHost
     Implements IDisposable
 
-    Public ReadOnly Folder As String = Directory.CreateTempSubdirectory("teldatix").FullName
+    Private ReadOnly Folder As String = Directory.CreateTempSubdirectory("teldatix").FullName
     Public ReadOnly Mail As String = Path.Combine(Folder, "mail")
     Private ReadOnly Address As String
     Private ReadOnly Service As Process
@@ -42,12 +42,12 @@ Public Class ServiceHost
         Throw New TimeoutException("a started program did not answer")
     End Sub
 
-    Public Function Start(ParamArray Arguments As String()) As Process
+    Private Function Start(ParamArray Arguments As String()) As Process
         Dim Info As New ProcessStartInfo("dotnet", Arguments) With {.WorkingDirectory = Folder}
         Return Process.Start(Info)
     End Function
 
-    Public Shared Function FreePort() As Integer
+    Private Shared Function FreePort() As Integer
         Dim Listener As New TcpListener(IPAddress.Loopback, 0)
         Listener.Start()
         FreePort = CType(Listener.LocalEndpoint, IPEndPoint).Port
@@ -64,6 +64,7 @@ Public Class ServiceHost
             Program.Kill(True)
             Program.WaitForExit()
         Next
+        Directory.Delete(Folder, True)
     End Sub
 End Class
 
