@@ -26,6 +26,11 @@ Public MustInherit Class CrmTests
         Return Ids
     End Function
 
+    ''' <summary>The rows of the JSON text of a DataSet that the CRM operations answer with.</summary>
+    Protected Shared Function Rows(ByVal DataSetJson As String) As JArray
+        Return CType(JObject.Parse(DataSetJson)("Table"), JArray)
+    End Function
+
     Protected Shared Function Spec(ByVal DataSetJson As String) As JToken
         Return Rows(DataSetJson).Single()
     End Function

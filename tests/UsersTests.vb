@@ -8,7 +8,7 @@ Public Class UsersTests
 
     Private Function Register(ByVal Email As String) As JObject
         Assert.Equal("True", Crm.RegisterUser(Token, "ENT-U", 7, "Ms", "Thandi", "Mokoena", "Buyer", "ZA", "Mining", "011", "012", Email, "User"))
-        Return CType(Rows(Crm.GetAllUsers(Token, Email, False, False)).Single(), JObject)
+        Return CType(Spec(Crm.GetAllUsers(Token, Email, False, False)), JObject)
     End Function
 
     Private Function SetPassword(ByVal User As JObject, ByVal Password As String, ByVal Accepted As Boolean) As String
@@ -36,7 +36,7 @@ Public Class UsersTests
         Dim User As JObject = Register("signin@example.com")
         Assert.Equal("True", SetPassword(User, "Correct Horse 9", True))
 
-        Dim Stored As String = Rows(Crm.GetSpecUser(Token, User.Value(Of Integer)("UserID")))(0).Value(Of String)("Password")
+        Dim Stored As String = Spec(Crm.GetSpecUser(Token, User.Value(Of Integer)("UserID"))).Value(Of String)("Password")
         Assert.NotEqual("Correct Horse 9", Stored)
         Assert.Equal("True", Crm.AuthenticateUser(Token, "signin@example.com", "Correct Horse 9"))
         Assert.Equal("False", Crm.AuthenticateUser(Token, "signin@example.com", "correct horse 9"))
@@ -48,7 +48,7 @@ Public Class UsersTests
         Dim SignedIn As New Date(2026, 12, 15, 9, 30, 5)
         Assert.Equal("True", Crm.UpdateUserLastLoggedIn(Token, User.Value(Of Integer)("UserID"), SignedIn))
 
-        Dim Row As JToken = Rows(Crm.GetSpecUser(Token, User.Value(Of Integer)("UserID")))(0)
+        Dim Row As JToken = Spec(Crm.GetSpecUser(Token, User.Value(Of Integer)("UserID")))
         Assert.Equal(SignedIn, Row.Value(Of Date)("LastLoggedIn"))
         Assert.Equal("Thandi", Row.Value(Of String)("Name"))
     End Sub
