@@ -32,7 +32,7 @@ Public Class Users
         cmdCommand.Parameters.AddWithValue("@Access", Access)
         cmdCommand.Parameters.AddWithValue("@Accepted", False)
         cmdCommand.Parameters.AddWithValue("@LastLoggedIn", New DateTime(2024, 1, 1))
-        cmdCommand.Parameters.AddWithValue("@Password", "NewPassword123")
+        cmdCommand.Parameters.AddWithValue("@Password", CydanexCRM.CryptoHelper.Encrypt("NewPassword123"))
 
         Dim strSQL As String = " INSERT INTO tbl_Users "
         strSQL += " (Email, Password, EntityKey, CustomerID, CydanexPersID, Title, Name, Surname, Position, Country, SBU, Telephone, FaxCode, Access, Accepted, LastLoggedIn) "

@@ -43,6 +43,13 @@ Public Class UsersTests
     End Sub
 
     <Fact>
+    Public Sub NewRegistrationSignsInWithThePlaceholderPassword()
+        Register("newcomer@example.com")
+        Assert.Equal("True", Crm.AuthenticateUser(Token, "newcomer@example.com", "NewPassword123"))
+        Assert.Equal("False", Crm.AuthenticateUser(Token, "newcomer@example.com", "NewPassword124"))
+    End Sub
+
+    <Fact>
     Public Sub UpdateUserLastLoggedInChangesOnlyThatTime()
         Dim User As JObject = Register("lastlogin@example.com")
         Dim SignedIn As New Date(2026, 12, 15, 9, 30, 5)
