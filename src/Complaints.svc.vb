@@ -502,11 +502,11 @@ Public Class Complaints
             dataAdapter.Fill(CydanexDataSet)
 
             ' The result is assigned only inside Try. If the query throws, the exception is
-            ' swallowed and the function returns Nothing, so callers must check for Nothing before
-            ' reading Tables(0).
+            ' thrown on to the caller.
             GetSpecComplaint = CydanexDataSet
 
         Catch ex As Exception
+            Throw
 
         Finally
             CydanexConnection.Close()
@@ -549,11 +549,11 @@ Public Class Complaints
             dataAdapter.SelectCommand = CydanexCommand
             dataAdapter.Fill(CydanexDataSet)
 
-            ' As in GetSpecComplaint, a failed query leaves the return value unassigned and the
-            ' function returns Nothing rather than an empty DataSet.
+            ' As in GetSpecComplaint, a failed query is thrown on to the caller.
             GetAllComplaint = CydanexDataSet
 
         Catch ex As Exception
+            Throw
 
         Finally
             CydanexConnection.Close()

@@ -111,8 +111,7 @@ Public Class Correspondence
     Public Function GetSpecKPI(KPIID As Integer) As DataSet
         ' Returns a DataSet whose first table holds the tbl_KPI rows with this KPIID. An id with
         ' no row gives a table with columns but no rows. If opening or querying throws, the
-        ' exception is swallowed and the function returns Nothing. Callers must check for Nothing
-        ' before reading Tables(0).
+        ' exception is thrown on to the caller.
         Dim dsData As New DataSet
         Dim MyConn As New SqlClient.SqlConnection
         MyConn.ConnectionString = WebConfigurationManager.ConnectionStrings("CydanexConnectionString").ToString()
@@ -135,6 +134,7 @@ Public Class Correspondence
             MyDA.Fill(dsData)
             Return dsData
         Catch ex As Exception
+            Throw
         Finally
             MyConn.Close()
         End Try
@@ -151,8 +151,7 @@ Public Class Correspondence
         MyConn.ConnectionString = WebConfigurationManager.ConnectionStrings("CydanexConnectionString").ToString()
         Dim MyCmd As New SqlClient.SqlCommand
         ' A Nothing argument leaves the parameter without a value, and SqlClient rejects it as not
-        ' supplied. That exception is swallowed below, and the function returns Nothing instead of
-        ' a DataSet.
+        ' supplied. That exception is thrown on to the caller below.
         MyCmd.Parameters.AddWithValue("@EntityKey", EntityKey)
         MyCmd.Parameters.AddWithValue("@CustomerID", CustomerID)
 
@@ -172,6 +171,7 @@ Public Class Correspondence
             MyDA.Fill(dsData)
             Return dsData
         Catch ex As Exception
+            Throw
         Finally
             MyConn.Close()
         End Try
@@ -304,8 +304,7 @@ Public Class Correspondence
     ' GET SPEC TRAFFIC LIGHT WITH TABLE TRAFFIC LIGHT EVALUATION
     Public Function GetSpecTrafficLight(TrafficID As Integer) As DataSet
         ' Returns the tbl_TrafficLights rows with this TrafficID in the first table of the
-        ' DataSet. An unmatched id gives an empty table. On any exception the function returns
-        ' Nothing.
+        ' DataSet. An unmatched id gives an empty table. Any exception is thrown on to the caller.
         Dim dsData As New DataSet
         Dim MyConn As New SqlClient.SqlConnection
         MyConn.ConnectionString = WebConfigurationManager.ConnectionStrings("CydanexConnectionString").ToString()
@@ -328,6 +327,7 @@ Public Class Correspondence
             MyDA.Fill(dsData)
             Return dsData
         Catch ex As Exception
+            Throw
         Finally
             MyConn.Close()
         End Try
@@ -336,7 +336,7 @@ Public Class Correspondence
     ' GET ALL TRAFFIC LIGHT WITH TABLE TRAFFIC LIGHT EVALUATION
     Public Function GetAllTrafficLight(EntityKey As String, CustomerID As String) As DataSet
         ' Matches rows whose EntityKey equals either argument. A Nothing argument, or any database
-        ' error, makes the function return Nothing rather than an empty DataSet.
+        ' error, is thrown on to the caller as an exception.
         Dim dsData As New DataSet
         Dim MyConn As New SqlClient.SqlConnection
         MyConn.ConnectionString = WebConfigurationManager.ConnectionStrings("CydanexConnectionString").ToString()
@@ -360,6 +360,7 @@ Public Class Correspondence
             MyDA.Fill(dsData)
             Return dsData
         Catch ex As Exception
+            Throw
         Finally
             MyConn.Close()
         End Try
@@ -455,8 +456,8 @@ Public Class Correspondence
 
     ' GET SPEC BATTERY LIMIT WITH TABLE BATTERY LIMIT
     Public Function GetSpecBatteryLimit(BatteryID As Integer) As DataSet
-        ' An unmatched BatteryID gives a table with no rows. A failure to open or query gives
-        ' Nothing.
+        ' An unmatched BatteryID gives a table with no rows. A failure to open or query is thrown
+        ' on to the caller.
         Dim dsData As New DataSet
         Dim MyConn As New SqlClient.SqlConnection
         MyConn.ConnectionString = WebConfigurationManager.ConnectionStrings("CydanexConnectionString").ToString()
@@ -479,6 +480,7 @@ Public Class Correspondence
             MyDA.Fill(dsData)
             Return dsData
         Catch ex As Exception
+            Throw
         Finally
             MyConn.Close()
         End Try
@@ -487,7 +489,7 @@ Public Class Correspondence
     ' GET ALL BATTERY LIMIT WITH TABLE BATTERY LIMIT
     Public Function GetAllBatteryLimit(EntityKey As String, CustomerID As String) As DataSet
         ' Both arguments are compared with EntityKey, so rows stored under either key are returned
-        ' together. Errors, including a Nothing argument, end in a Nothing return.
+        ' together. Errors, including a Nothing argument, are thrown on to the caller.
         Dim dsData As New DataSet
         Dim MyConn As New SqlClient.SqlConnection
         MyConn.ConnectionString = WebConfigurationManager.ConnectionStrings("CydanexConnectionString").ToString()
@@ -511,6 +513,7 @@ Public Class Correspondence
             MyDA.Fill(dsData)
             Return dsData
         Catch ex As Exception
+            Throw
         Finally
             MyConn.Close()
         End Try
@@ -784,7 +787,7 @@ Public Class Correspondence
     ' GET SPEC BRICKWALLING WITH TABLE BRICKWALLING
     Public Function GetSpecBrickwalling(BrickID As Integer) As DataSet
         ' Returns the tbl_Brickwallings rows with this BrickID, all 75 score columns included. An
-        ' unmatched id gives an empty table. Any exception leaves the return value as Nothing.
+        ' unmatched id gives an empty table. Any exception is thrown on to the caller.
         Dim dsData As New DataSet
         Dim MyConn As New SqlClient.SqlConnection
         MyConn.ConnectionString = WebConfigurationManager.ConnectionStrings("CydanexConnectionString").ToString()
@@ -807,6 +810,7 @@ Public Class Correspondence
             MyDA.Fill(dsData)
             Return dsData
         Catch ex As Exception
+            Throw
         Finally
             MyConn.Close()
         End Try
@@ -815,7 +819,7 @@ Public Class Correspondence
     ' GET ALL BRICKWALLING WITH TABLE BRICKWALLING
     Public Function GetAllBrickwalling(EntityKey As String, CustomerID As String) As DataSet
         ' Rows keyed by either argument are returned in one table. NULL keys never match, and a
-        ' failure returns Nothing.
+        ' failure is thrown on to the caller.
         Dim dsData As New DataSet
         Dim MyConn As New SqlClient.SqlConnection
         MyConn.ConnectionString = WebConfigurationManager.ConnectionStrings("CydanexConnectionString").ToString()
@@ -839,6 +843,7 @@ Public Class Correspondence
             MyDA.Fill(dsData)
             Return dsData
         Catch ex As Exception
+            Throw
         Finally
             MyConn.Close()
         End Try
@@ -939,8 +944,7 @@ Public Class Correspondence
 
     ' GET SPEC KEY ACCOUNT MANAGEMENT WITH TABLE KEY ACCOUNT MANAGEMENT
     Public Function GetSpecKAM(KAMID As Integer) As DataSet
-        ' An unmatched KAMID gives a table with no rows. Any exception makes the function return
-        ' Nothing.
+        ' An unmatched KAMID gives a table with no rows. Any exception is thrown on to the caller.
         Dim dsData As New DataSet
         Dim MyConn As New SqlClient.SqlConnection
         MyConn.ConnectionString = WebConfigurationManager.ConnectionStrings("CydanexConnectionString").ToString()
@@ -963,6 +967,7 @@ Public Class Correspondence
             MyDA.Fill(dsData)
             Return dsData
         Catch ex As Exception
+            Throw
         Finally
             MyConn.Close()
         End Try
@@ -971,7 +976,7 @@ Public Class Correspondence
     ' GET ALL KEY ACCOUNT MANAGEMENT WITH TABLE KEY ACCOUNT MANAGEMENT
     Public Function GetAllKAM(EntityKey As String, CustomerID As String) As DataSet
         ' Both arguments are tested against EntityKey, so the result combines rows for either key.
-        ' A Nothing argument or a database error returns Nothing.
+        ' A Nothing argument or a database error is thrown on to the caller.
         Dim dsData As New DataSet
         Dim MyConn As New SqlClient.SqlConnection
         MyConn.ConnectionString = WebConfigurationManager.ConnectionStrings("CydanexConnectionString").ToString()
@@ -995,6 +1000,7 @@ Public Class Correspondence
             MyDA.Fill(dsData)
             Return dsData
         Catch ex As Exception
+            Throw
         Finally
             MyConn.Close()
         End Try
@@ -1107,7 +1113,7 @@ Public Class Correspondence
     ' GET SPEC DOCUMENT WITH TABLE DOCUMENT
     Public Function GetSpecDocument(DocID As Integer) As DataSet
         ' Returns the tbl_Documents rows with this DocID. An unmatched id gives an empty table,
-        ' and any exception gives Nothing.
+        ' and any exception is thrown on to the caller.
         Dim dsData As New DataSet
         Dim MyConn As New SqlClient.SqlConnection
         MyConn.ConnectionString = WebConfigurationManager.ConnectionStrings("CydanexConnectionString").ToString()
@@ -1130,6 +1136,7 @@ Public Class Correspondence
             MyDA.Fill(dsData)
             Return dsData
         Catch ex As Exception
+            Throw
         Finally
             MyConn.Close()
         End Try
@@ -1138,7 +1145,7 @@ Public Class Correspondence
     ' GET ALL DOCUMENTS WITH TABLE DOCUMENT
     Public Function GetAllDocuments(EntityKey As String, CustomerID As String) As DataSet
         ' Rows whose EntityKey equals either argument are returned in one table. A NULL EntityKey
-        ' never matches, and a failure returns Nothing.
+        ' never matches, and a failure is thrown on to the caller.
         Dim dsData As New DataSet
         Dim MyConn As New SqlClient.SqlConnection
         MyConn.ConnectionString = WebConfigurationManager.ConnectionStrings("CydanexConnectionString").ToString()
@@ -1162,6 +1169,7 @@ Public Class Correspondence
             MyDA.Fill(dsData)
             Return dsData
         Catch ex As Exception
+            Throw
         Finally
             MyConn.Close()
         End Try

@@ -132,6 +132,7 @@ Public Class Customers
             Dim da As New SqlDataAdapter(cmdCust)
             da.Fill(Ds)
         Catch ex As Exception
+            Throw
         Finally
             cnInfo.Close()
         End Try
@@ -161,6 +162,7 @@ Public Class Customers
             Dim da As New SqlDataAdapter(cmdCust)
             da.Fill(Ds)
         Catch ex As Exception
+            Throw
         Finally
             cnInfo.Close()
         End Try

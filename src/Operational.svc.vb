@@ -133,6 +133,7 @@ Public Class Operational
             adp.Fill(ds)
             Return ds
         Catch ex As Exception
+            Throw
 
         Finally
             mConnection.Close()
@@ -168,6 +169,7 @@ Public Class Operational
             adp.Fill(ds)
             Return ds
         Catch ex As Exception
+            Throw
 
         Finally
             mConnection.Close()
@@ -367,6 +369,7 @@ Public Class Operational
             adp.Fill(ds)
             Return ds
         Catch ex As Exception
+            Throw
 
         Finally
             mConnection.Close()
@@ -400,6 +403,7 @@ Public Class Operational
             adp.Fill(ds)
             Return ds
         Catch ex As Exception
+            Throw
 
         Finally
             mConnection.Close()

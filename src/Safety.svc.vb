@@ -155,6 +155,7 @@ Public Class Safety
             Return SQLds
 
         Catch ex As Exception
+            Throw
         Finally
             SQLconn.Close()
         End Try
@@ -191,6 +192,7 @@ Public Class Safety
             Return SQLds
 
         Catch ex As Exception
+            Throw
         Finally
             SQLconn.Close()
         End Try
@@ -330,6 +332,7 @@ Public Class Safety
             Return SQLds
 
         Catch ex As Exception
+            Throw
         Finally
             SQLconn.Close()
         End Try
@@ -363,6 +366,7 @@ Public Class Safety
             Return SQLds
 
         Catch ex As Exception
+            Throw
         Finally
             SQLconn.Close()
         End Try
@@ -394,6 +398,7 @@ Public Class Safety
             Return SQLds
 
         Catch ex As Exception
+            Throw
         Finally
             SQLconn.Close()
         End Try
@@ -572,6 +577,7 @@ Public Class Safety
             Return SQLds
 
         Catch ex As Exception
+            Throw
         Finally
             SQLconn.Close()
         End Try
@@ -605,6 +611,7 @@ Public Class Safety
             Return SQLds
 
         Catch ex As Exception
+            Throw
         Finally
             SQLconn.Close()
         End Try

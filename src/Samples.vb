@@ -158,8 +158,7 @@ Public Class Samples
 
     ''' <summary>
     ''' Returns the sample with this SampleID in Tables(0), with zero rows when none exists. On any
-    ''' error the exception is discarded and the function ends without a Return, so it gives
-    ''' Nothing.
+    ''' error the exception is thrown on to the caller.
     ''' </summary>
     Public Function GetSpecSample(ByVal SampleID As Integer) As DataSet
         Dim oData As New DataSet
@@ -193,6 +192,7 @@ Public Class Samples
             Return oData
 
         Catch ex As Exception
+            Throw
 
         Finally
             oSQL.Close()
@@ -202,7 +202,7 @@ Public Class Samples
 
     ''' <summary>
     ''' Returns samples in the given Completed state whose EntityKey equals either the entity key or
-    ''' the customer number as text. Errors yield Nothing.
+    ''' the customer number as text. Errors are thrown on to the caller.
     ''' </summary>
     Public Function GetAllSample(ByVal EntityKey As String, ByVal CustomerID As Integer, ByVal Completed As String) As DataSet
         Dim oData As New DataSet
@@ -241,6 +241,7 @@ Public Class Samples
             Return oData
 
         Catch ex As Exception
+            Throw
 
         Finally
             oSQL.Close()

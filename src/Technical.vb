@@ -4,7 +4,8 @@ Imports System.Web.Configuration
 
 ''' <summary>
 ''' Data access for tbl_TestWork and tbl_VMPresentations, following the same pattern as Samples.
-''' Each call uses one connection closed in Finally, and errors become a message string or Nothing.
+''' Each call uses one connection closed in Finally, and errors become a message string or are
+''' thrown on to the caller.
 ''' </summary>
 Public Class Technical
 
@@ -129,7 +130,7 @@ Public Class Technical
 
     ''' <summary>
     ''' Returns the matching row in Tables(0), or zero rows if none exists. If any exception occurs
-    ''' it returns Nothing, since the Catch swallows it and the function ends without a Return.
+    ''' the Catch throws it on to the caller.
     ''' </summary>
     Public Function GetSpecTestWork(TestID As Integer) As DataSet
         Dim oData As New DataSet
@@ -162,6 +163,7 @@ Public Class Technical
             Return oData
 
         Catch ex As Exception
+            Throw
 
         Finally
             oSQL.Close()
@@ -171,7 +173,7 @@ Public Class Technical
 
     ''' <summary>
     ''' Returns every test-work row whose EntityKey equals either the entity key or the customer
-    ''' number as text. There is no completion filter, and errors yield Nothing.
+    ''' number as text. There is no completion filter, and errors are thrown on to the caller.
     ''' </summary>
     Public Function GetAllTestWork(EntityKey As String, CustomerID As Integer) As DataSet
         Dim oData As New DataSet
@@ -207,6 +209,7 @@ Public Class Technical
             Return oData
 
         Catch ex As Exception
+            Throw
 
         Finally
             oSQL.Close()
@@ -329,7 +332,7 @@ Public Class Technical
 
     ''' <summary>
     ''' Returns the presentation with this VMPresID in Tables(0), zero rows when none exists, or
-    ''' Nothing on any error.
+    ''' throws on any error.
     ''' </summary>
     Public Function GetSpecVMPresentation(ByVal VMPresID As Integer) As DataSet
         Dim oData As New DataSet
@@ -362,6 +365,7 @@ Public Class Technical
             Return oData
 
         Catch ex As Exception
+            Throw
 
         Finally
             oSQL.Close()
@@ -370,8 +374,8 @@ Public Class Technical
     End Function
 
     ''' <summary>
-    ''' Matches on EntityKey or the customer number as text, with no further filter. Errors yield
-    ''' Nothing.
+    ''' Matches on EntityKey or the customer number as text, with no further filter. Errors are
+    ''' thrown on to the caller.
     ''' </summary>
     Public Function GetAllVMPresentation(ByVal EntityKey As String, ByVal CustomerID As Integer) As DataSet
         Dim oData As New DataSet
@@ -406,6 +410,7 @@ Public Class Technical
             Return oData
 
         Catch ex As Exception
+            Throw
 
         Finally
             oSQL.Close()

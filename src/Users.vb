@@ -235,6 +235,7 @@ Public Class Users
             GetAllUsers = ds
 
         Catch ex As Exception
+            Throw
 
         Finally
             'Close the connection
@@ -273,6 +274,7 @@ Public Class Users
             GetSpecUser = ds
 
         Catch ex As Exception
+            Throw
 
         Finally
 

@@ -20,6 +20,20 @@ Public Class ErrorPathTests
     End Sub
 
     <Fact>
+    Public Sub AGetAllWithTheEntityKeyLeftAsNothingAnswersAFault()
+        Dim Calls As Func(Of String)() = {
+            Function() Crm.GetAllKPIs(Token, Nothing, CStr(CustomerNumber)), Function() Crm.GetAllDocuments(Token, Nothing, CStr(CustomerNumber)),
+            Function() Crm.GetAllKAMs(Token, Nothing, CStr(CustomerNumber)), Function() Crm.GetAllTrafficLights(Token, Nothing, CStr(CustomerNumber)),
+            Function() Crm.GetAllBatteryLimits(Token, Nothing, CStr(CustomerNumber)), Function() Crm.GetAllBrickwallings(Token, Nothing, CStr(CustomerNumber)),
+            Function() Crm.GetAllPTO(Token, Nothing, CustomerNumber), Function() Crm.GetAllChecklist(Token, Nothing, CustomerNumber),
+            Function() Crm.GetAllSAR(Token, Nothing, CustomerNumber), Function() Crm.GetAllSpotCheck(Token, Nothing, CustomerNumber),
+            Function() Crm.GetAllSaleForecast(Token, Nothing, CustomerNumber), Function() Crm.GetAllTestWork(Token, Nothing, CustomerNumber),
+            Function() Crm.GetAllVMPresentation(Token, Nothing, CustomerNumber), Function() Crm.GetAllSample(Token, Nothing, CustomerNumber, "No"),
+            Function() Crm.GetAllComplaint(Token, Nothing, CustomerNumber, "No", "")}
+        Assert.All(Calls, Sub([Call]) Assert.Contains("'@EntityKey', which was not supplied", Assert.Throws(Of FaultException)(Function() [Call]()).Message))
+    End Sub
+
+    <Fact>
     Public Sub AGetSpecOfAnUnknownIdGivesAnEmptyTable()
         Dim Answers As String() = {Crm.GetSpecKPI(Token, 987654), Crm.GetSpecPTO(Token, 987654), Crm.GetSpecSpotCheck(Token, 987654), Crm.GetSpecTestWork(Token, 987654), Crm.GetSpecComplaint(Token, 987654), Crm.GetSpecCustomer(Token, 987654), Crm.GetSpecSample(Token, 987654)}
         Assert.All(Answers, Sub(Answer) Assert.Empty(Rows(Answer)))
