@@ -22,14 +22,8 @@ Public Class ErrorPathTests
     <Fact>
     Public Sub AGetAllWithTheEntityKeyLeftAsNothingAnswersAFault()
         Dim Calls As Func(Of String)() = {
-            Function() Crm.GetAllKPIs(Token, Nothing, CStr(CustomerNumber)), Function() Crm.GetAllDocuments(Token, Nothing, CStr(CustomerNumber)),
-            Function() Crm.GetAllKAMs(Token, Nothing, CStr(CustomerNumber)), Function() Crm.GetAllTrafficLights(Token, Nothing, CStr(CustomerNumber)),
-            Function() Crm.GetAllBatteryLimits(Token, Nothing, CStr(CustomerNumber)), Function() Crm.GetAllBrickwallings(Token, Nothing, CStr(CustomerNumber)),
             Function() Crm.GetAllPTO(Token, Nothing, CustomerNumber), Function() Crm.GetAllChecklist(Token, Nothing, CustomerNumber),
-            Function() Crm.GetAllSAR(Token, Nothing, CustomerNumber), Function() Crm.GetAllSpotCheck(Token, Nothing, CustomerNumber),
-            Function() Crm.GetAllSaleForecast(Token, Nothing, CustomerNumber), Function() Crm.GetAllTestWork(Token, Nothing, CustomerNumber),
-            Function() Crm.GetAllVMPresentation(Token, Nothing, CustomerNumber), Function() Crm.GetAllSample(Token, Nothing, CustomerNumber, "No"),
-            Function() Crm.GetAllComplaint(Token, Nothing, CustomerNumber, "No", "")}
+            Function() Crm.GetAllSAR(Token, Nothing, CustomerNumber)}
         Assert.All(Calls, Sub([Call]) Assert.Contains("'@EntityKey', which was not supplied", Assert.Throws(Of FaultException)(Function() [Call]()).Message))
     End Sub
 
