@@ -261,7 +261,6 @@ Public Class Complaints
         Try
             CydanexConnection.Open()
             Dim dataAdapter As New SqlClient.SqlDataAdapter
-            Dim Senmindatatable As New DataTable
 
             dataAdapter.SelectCommand = CydanexCommand
             ' Fill opens nothing itself here because the connection is already open. It runs the
@@ -447,7 +446,6 @@ Public Class Complaints
         Try
             CydanexConnection.Open()
             Dim dataAdapter As New SqlClient.SqlDataAdapter
-            Dim Senmindatatable As New DataTable
 
             dataAdapter.SelectCommand = CydanexCommand
             ' The UPDATE returns no result set, so Fill only executes the statement and leaves the
@@ -496,7 +494,6 @@ Public Class Complaints
         Try
             CydanexConnection.Open()
             Dim dataAdapter As New SqlClient.SqlDataAdapter
-            Dim Senmindatatable As New DataTable
 
             dataAdapter.SelectCommand = CydanexCommand
             dataAdapter.Fill(CydanexDataSet)
@@ -544,7 +541,6 @@ Public Class Complaints
         Try
             CydanexConnection.Open()
             Dim dataAdapter As New SqlClient.SqlDataAdapter
-            Dim Senmindatatable As New DataTable
 
             dataAdapter.SelectCommand = CydanexCommand
             dataAdapter.Fill(CydanexDataSet)

@@ -46,7 +46,6 @@ Public Class Correspondence
             ' Finally block closes it, whether the statement succeeds or throws.
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             ' The alias is ReturnId but the lookup asks for ReturnID. DataTable column lookup
@@ -92,7 +91,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             ' Assigning True to a String stores the text "True". An UPDATE returns no result set,
@@ -129,7 +127,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             Return dsData
@@ -166,7 +163,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             Return dsData
@@ -290,7 +286,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             ReturnID = dsData.Tables(0).Rows(0)("ReturnID").ToString()
@@ -322,7 +317,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             Return dsData
@@ -355,7 +349,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             Return dsData
@@ -399,7 +392,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             ReturnID = dsData.Tables(0).Rows(0)("ReturnID").ToString()
@@ -440,7 +432,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             ' The text "True" is returned after the statement runs, whether or not a row had this
@@ -475,7 +466,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             Return dsData
@@ -508,7 +498,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             Return dsData
@@ -642,7 +631,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             ReturnID = dsData.Tables(0).Rows(0)("ReturnID").ToString()
@@ -770,7 +758,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             ' Assigning True to a String gives "True". It is set after Fill completes, whether or
@@ -805,7 +792,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             Return dsData
@@ -838,7 +824,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             Return dsData
@@ -886,7 +871,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             ReturnID = dsData.Tables(0).Rows(0)("ReturnID").ToString()
@@ -930,7 +914,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             ReturnID = True
@@ -962,7 +945,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             Return dsData
@@ -995,7 +977,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             Return dsData
@@ -1050,7 +1031,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             ReturnID = dsData.Tables(0).Rows(0)("ReturnID").ToString()
@@ -1096,7 +1076,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             ' "True" is stored as text here. Callers that parse it as Boolean must also handle the
@@ -1131,7 +1110,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             Return dsData
@@ -1164,7 +1142,6 @@ Public Class Correspondence
         Try
             MyConn.Open()
             Dim MyDA As New SqlClient.SqlDataAdapter
-            Dim MyDT As New DataTable
             MyDA.SelectCommand = MyCmd
             MyDA.Fill(dsData)
             Return dsData

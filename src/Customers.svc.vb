@@ -47,7 +47,6 @@ Public Class Customers
         Try
             cnInfo.Open()
             Dim Da As New SqlDataAdapter
-            Dim Dt As New DataTable
             Da.SelectCommand = cmdCust
             Da.Fill(Ds)
             Resp = True

@@ -51,7 +51,6 @@ Public Class Operational
             mConnection.Open()
 
             Dim adp As New SqlDataAdapter
-            Dim dt As New DataTable
             adp.SelectCommand = mCmd
             adp.Fill(ds)
             ' The alias is ReturnId, but DataRow lookup by name falls back to a case-insensitive
@@ -94,7 +93,6 @@ Public Class Operational
             mConnection.Open()
 
             Dim adp As New SqlDataAdapter
-            Dim dt As New DataTable
             adp.SelectCommand = mCmd
             adp.Fill(ds)
             ' Assigning the Boolean to a String gives "True". This is returned whenever the
@@ -128,7 +126,6 @@ Public Class Operational
         Try
             mConnection.Open()
             Dim adp As New SqlDataAdapter
-            Dim dt As New DataTable
             adp.SelectCommand = mCmd
             adp.Fill(ds)
             Return ds
@@ -164,7 +161,6 @@ Public Class Operational
             mConnection.Open()
 
             Dim adp As New SqlDataAdapter
-            Dim dt As New DataTable
             adp.SelectCommand = mCmd
             adp.Fill(ds)
             Return ds
@@ -252,7 +248,6 @@ Public Class Operational
             mConnection.Open()
 
             Dim adp As New SqlDataAdapter
-            Dim dt As New DataTable
             adp.SelectCommand = mCmd
             adp.Fill(ds)
             mOutCome = ds.Tables(0).Rows(0)("ReturnID").ToString
@@ -331,7 +326,6 @@ Public Class Operational
             mConnection.Open()
 
             Dim adp As New SqlDataAdapter
-            Dim dt As New DataTable
             adp.SelectCommand = mCmd
             adp.Fill(ds)
             ' "True" is returned even if no row has that SaleID.
@@ -364,7 +358,6 @@ Public Class Operational
         Try
             mConnection.Open()
             Dim adp As New SqlDataAdapter
-            Dim dt As New DataTable
             adp.SelectCommand = mCmd
             adp.Fill(ds)
             Return ds
@@ -398,7 +391,6 @@ Public Class Operational
             mConnection.Open()
 
             Dim adp As New SqlDataAdapter
-            Dim dt As New DataTable
             adp.SelectCommand = mCmd
             adp.Fill(ds)
             Return ds

@@ -53,7 +53,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             ' Fill runs the whole batch. The INSERT produces no result set, so the SELECT becomes
             ' Tables(0).
@@ -109,7 +108,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             ' The UPDATE returns no result set, so Fill only executes it and leaves SQLds without
             ' tables.
@@ -148,7 +146,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             SQLadp.Fill(SQLds)
 
@@ -185,7 +182,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             SQLadp.Fill(SQLds)
 
@@ -240,7 +236,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             SQLadp.Fill(SQLds)
 
@@ -289,7 +284,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             SQLadp.Fill(SQLds)
 
@@ -325,7 +319,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             SQLadp.Fill(SQLds)
 
@@ -359,7 +352,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             SQLadp.Fill(SQLds)
 
@@ -391,7 +383,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             SQLadp.Fill(SQLds)
 
@@ -431,7 +422,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             SQLadp.Fill(SQLds)
 
@@ -488,7 +478,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             SQLadp.Fill(SQLds)
 
@@ -535,7 +524,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             SQLadp.Fill(SQLds)
 
@@ -570,7 +558,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             SQLadp.Fill(SQLds)
 
@@ -604,7 +591,6 @@ Public Class Safety
         Try
             SQLconn.Open()
             Dim SQLadp As New SqlClient.SqlDataAdapter
-            Dim dt_CompanyTableCounts As New DataTable
             SQLadp.SelectCommand = SQLcmd
             SQLadp.Fill(SQLds)
 

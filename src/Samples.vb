@@ -65,7 +65,6 @@ Public Class Samples
             oSQL.Open()
             'DATA ADAPTER STUFF
             Dim oDataAdapter As New SqlDataAdapter
-            Dim oDataTable As New DataTable
 
             oDataAdapter.SelectCommand = oSQLCommand
 
@@ -138,7 +137,6 @@ Public Class Samples
             oSQL.Open()
             'DATA ADAPTER STUFF
             Dim oDataAdapter As New SqlDataAdapter
-            Dim oDataTable As New DataTable
 
             oDataAdapter.SelectCommand = oSQLCommand
 
@@ -183,7 +181,6 @@ Public Class Samples
             oSQL.Open()
             'DATA ADAPTER STUFF
             Dim oDataAdapter As New SqlDataAdapter
-            Dim oDataTable As New DataTable
 
             oDataAdapter.SelectCommand = oSQLCommand
 
@@ -233,7 +230,6 @@ Public Class Samples
             oSQL.Open()
             'DATA ADAPTER STUFF
             Dim oDataAdapter As New SqlDataAdapter
-            Dim oDataTable As New DataTable
 
             oDataAdapter.SelectCommand = oSQLCommand
 

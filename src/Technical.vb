@@ -53,7 +53,6 @@ Public Class Technical
             oSQL.Open()
             'DATA ADAPTER STUFF
             Dim oDataAdapter As New SqlDataAdapter
-            Dim oDataTable As New DataTable
 
             oDataAdapter.SelectCommand = oSQLCommand
 
@@ -110,7 +109,6 @@ Public Class Technical
             oSQL.Open()
             'DATA ADAPTER STUFF
             Dim oDataAdapter As New SqlDataAdapter
-            Dim oDataTable As New DataTable
 
             oDataAdapter.SelectCommand = oSQLCommand
 
@@ -155,7 +153,6 @@ Public Class Technical
             oSQL.Open()
             'DATA ADAPTER STUFF
             Dim oDataAdapter As New SqlDataAdapter
-            Dim oDataTable As New DataTable
 
             oDataAdapter.SelectCommand = oSQLCommand
 
@@ -201,7 +198,6 @@ Public Class Technical
             oSQL.Open()
             'DATA ADAPTER STUFF
             Dim oDataAdapter As New SqlDataAdapter
-            Dim oDataTable As New DataTable
 
             oDataAdapter.SelectCommand = oSQLCommand
 
@@ -258,7 +254,6 @@ Public Class Technical
             oSQL.Open()
             'DATA ADAPTER STUFF
             Dim oDataAdapter As New SqlDataAdapter
-            Dim oDataTable As New DataTable
 
             oDataAdapter.SelectCommand = oSQLCommand
 
@@ -312,7 +307,6 @@ Public Class Technical
             oSQL.Open()
             'DATA ADAPTER STUFF
             Dim oDataAdapter As New SqlDataAdapter
-            Dim oDataTable As New DataTable
 
             oDataAdapter.SelectCommand = oSQLCommand
 
@@ -357,7 +351,6 @@ Public Class Technical
             oSQL.Open()
             'DATA ADAPTER STUFF
             Dim oDataAdapter As New SqlDataAdapter
-            Dim oDataTable As New DataTable
 
             oDataAdapter.SelectCommand = oSQLCommand
 
@@ -402,7 +395,6 @@ Public Class Technical
             oSQL.Open()
             'DATA ADAPTER STUFF
             Dim oDataAdapter As New SqlDataAdapter
-            Dim oDataTable As New DataTable
 
             oDataAdapter.SelectCommand = oSQLCommand
 

@@ -49,7 +49,6 @@ Public Class Users
 
             'Fill the datatable
             Dim da As New SqlDataAdapter
-            Dim dt As New DataTable
 
             da.SelectCommand = cmdCommand
             da.Fill(ds)
@@ -108,7 +107,6 @@ Public Class Users
 
             'Fill the datatable
             Dim da As New SqlDataAdapter
-            Dim dt As New DataTable
 
             da.SelectCommand = cmdCommand
             da.Fill(ds)
@@ -151,7 +149,6 @@ Public Class Users
 
             'Fill the datatable
             Dim da As New SqlDataAdapter
-            Dim dt As New DataTable
 
             da.SelectCommand = cmdCommand
             da.Fill(ds)
@@ -227,7 +224,6 @@ Public Class Users
 
             'Fill the datatable
             Dim da As New SqlDataAdapter
-            Dim dt As New DataTable
 
             da.SelectCommand = cmdCommand
             da.Fill(ds)
@@ -266,7 +262,6 @@ Public Class Users
 
             'Fill the datatable
             Dim da As New SqlDataAdapter
-            Dim dt As New DataTable
 
             da.SelectCommand = cmdCommand
             da.Fill(ds)
