@@ -30,6 +30,6 @@ Public Class EmailWcfService
             client.Disconnect(True)
         End Using
 
-        Return CBool(True)
+        Return True
     End Function
 End Class

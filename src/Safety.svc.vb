@@ -436,7 +436,7 @@ Public Class Safety
         Finally
             SQLconn.Close()
         End Try
-        Return tmpresult.ToString
+        Return tmpresult
     End Function
 
 #End Region
