@@ -174,9 +174,9 @@ Public Class Users
             If row("Email").ToString = Email Then
                 Found = True
                 If (Found) Then
-                    Dim firstHash As String = CydanexCRM.CryptoHelper.Decrypt(row.Item("Password"))
+                    Dim storedPassword As String = CydanexCRM.CryptoHelper.Decrypt(row.Item("Password"))
 
-                    If firstHash = Password Then
+                    If storedPassword = Password Then
                         AuthenticateUser = True
                         Exit Function
                     Else
